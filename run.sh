@@ -27,5 +27,5 @@ for i in $(seq 60); do
 done
 case "$1" in
     start) echo "Serving http://127.0.0.1:8080/ReportCompareReceipt.aspx"; wait ;;
-    test) dotnet test tests/Tests.vbproj --no-build ;;
+    test) dotnet test tests/Tests.vbproj ;;
 esac
