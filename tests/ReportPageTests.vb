@@ -54,10 +54,14 @@ Public Class ReportPageTests
         End Using
     End Function
 
-    Private Function Show(ParamArray choices() As String) As String
+    Private Shared Function Open() As String
         Using web As New Net.WebClient
-            Return Post(web.DownloadString(Url), choices.Concat({"BtnShowReport=Show report"}).ToArray())
+            Return web.DownloadString(Url)
         End Using
+    End Function
+
+    Private Function Show(ParamArray choices() As String) As String
+        Return Post(Open(), choices.Concat({"BtnShowReport=Show report"}).ToArray())
     End Function
 
     Private Shared Function Selected(page As String, list As String) As String
@@ -67,10 +71,7 @@ Public Class ReportPageTests
 
     <Fact>
     Public Sub OpenPage_ListsShopsMonthsAndSelectsToday()
-        Dim page As String
-        Using web As New Net.WebClient
-            page = web.DownloadString(Url)
-        End Using
+        Dim page = Open()
         Assert.Contains("<option value=""9001"">Test shop one</option>", page)
         Assert.Contains("<option value=""9002"">Test shop two</option>", page)
         For Each list In {"Rdo1_DdlDay", "Rdo3s_DdlDay", "Rdo3e_DdlDay"}
