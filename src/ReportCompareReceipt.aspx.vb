@@ -40,13 +40,14 @@ Partial Class Reports_ReportCompareReceipt
 
     End Sub
     ''' <summary>
-    ''' Offers four years, from last year to two years ahead. For LangID 2 the text is the year plus
-    ''' 543 while the value stays the plain year. Items(i) assumes each list starts empty.
+    ''' Offers four years, from last year to two years ahead. For any LangID other than 1, as in
+    ''' ShowMonth, the text is the year plus 543 while the value stays the plain year. Items(i)
+    ''' assumes each list starts empty.
     ''' </summary>
     Public Sub ShowYear()
         Dim i As Integer
         For i = 0 To 3
-            If Session(" LangID") = 2 Then
+            If Session(" LangID") <> 1 Then
                 Rdo1_DdlYear.Items.Add(Now.Year + i - 1 + 543)
                 Rdo1_DdlYear.Items(i).Value = Now.Year + i - 1
 

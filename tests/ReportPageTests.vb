@@ -169,3 +169,24 @@ Public Class ReportPageTests
         Assert.Contains("<td colspan=""4"" style=""color:Red;"">No Receipt.</td><td>&nbsp;</td><td>&nbsp;</td><td>N1</td>", page)
     End Sub
 End Class
+
+''' <summary>ShowYear of the page, with a session whose LangID is neither 1 nor 2, which no page of this site sets.</summary>
+Public Class ShowYearTests
+    Inherits Reports_ReportCompareReceipt
+
+    <Fact>
+    Public Sub ShowYear_FillsTheYearListsForAnyOtherLanguageAsShowMonthDoes()
+        HttpContext.Current = New HttpContext(New HttpRequest("", "http://127.0.0.1/", ""), New HttpResponse(TextWriter.Null))
+        Dim items As New SessionState.SessionStateItemCollection
+        items(" LangID") = 3
+        SessionState.SessionStateUtility.AddHttpSessionStateToContext(HttpContext.Current, New SessionState.HttpSessionStateContainer(
+            "1", items, Nothing, 20, True, HttpCookieMode.UseCookies, SessionState.SessionStateMode.InProc, False))
+        Dim lists = {New DropDownList, New DropDownList, New DropDownList, New DropDownList}
+        Rdo1_DdlYear = lists(0) : Rdo2_DdlYear = lists(1) : Rdo3s_DdlYear = lists(2) : Rdo3e_DdlYear = lists(3)
+        ShowYear()
+        For Each list In lists
+            Assert.Equal(Now.Year.ToString(), list.Items(1).Value)
+            Assert.Equal((Now.Year + 543).ToString(), list.Items(1).Text)
+        Next
+    End Sub
+End Class
