@@ -1,5 +1,4 @@
 Imports System.Data
-Imports System.Data.SqlClient
 Imports System.Globalization
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
