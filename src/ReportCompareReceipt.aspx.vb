@@ -8,7 +8,7 @@ Partial Class Reports_ReportCompareReceipt
     Dim objDB As New POSMySQL.POSControl.CDBUtil
     Dim objCnn As New MySql.Data.MySqlClient.MySqlConnection
     Dim objInfo As New POSReportClass.ClsInfo
-    Dim getData As New POSReportClass.ClsCompareReceipt
+    Dim objCompareReceipt As New POSReportClass.ClsCompareReceipt
     Dim InvC As CultureInfo = CultureInfo.InvariantCulture
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         objCnn = objDB.EstablishConnection
@@ -150,13 +150,11 @@ Partial Class Reports_ReportCompareReceipt
 
     End Sub
     Public Sub ShowShop()
-        ' This local table hides the getData field for the rest of the method.
-        Dim getData As New DataTable
-        getData = objInfo.ShopInfo(objDB, objCnn)
+        Dim dtShop As DataTable = objInfo.ShopInfo(objDB, objCnn)
         ' The table from ShopInfo must contain ProductLevelName and ProductLevelID.
         DdlProductLevel.DataTextField = "ProductLevelName"
         DdlProductLevel.DataValueField = "ProductLevelID"
-        DdlProductLevel.DataSource = getData
+        DdlProductLevel.DataSource = dtShop
         DdlProductLevel.DataBind()
     End Sub
     Public Sub getRecordReceipt()
@@ -212,7 +210,7 @@ Partial Class Reports_ReportCompareReceipt
         End If
 
         Dim Data As New DataSet
-        getData.ReceiptCompareBill2(objDB, objCnn, DdlProductLevel.SelectedValue, DateStart, DateStop, DdlViewReport.SelectedValue, Data)
+        objCompareReceipt.ReceiptCompareBill2(objDB, objCnn, DdlProductLevel.SelectedValue, DateStart, DateStop, DdlViewReport.SelectedValue, Data)
         ' View 1 shows table 0 and any other view shows table 1, so the data set must hold both
         ' tables.
         If DdlViewReport.SelectedValue = 1 Then
