@@ -252,7 +252,7 @@ Partial Class Reports_ReportCompareReceipt
             ' their columns.
             Dim HeaderGridRow As GridViewRow = New GridViewRow(0, 0, DataControlRowType.Header, DataControlRowState.Insert)
             Dim HeaderGridRow_s As GridViewRow = gv.HeaderRow
-            Dim HeaderCell As TableCell = New TableCell()
+            Dim HeaderCell As TableCell
 
             HeaderCell = New TableCell()
             HeaderCell.Text = "RECEIPT"
