@@ -84,22 +84,20 @@ Partial Class Reports_ReportCompareReceipt
                                   8, 9, 10, 11, 12}
         Dim Months_Th() As String = New String(11) {" มกราคม", " กุมภาพันธ์", " มีนาคม", " เมษายน", " พฤษภาคม", " มิถุนายน", " กรกฏาคม", _
                                           " สิงหาคม", " กันยายน", " ตุลาคม", " พฤศจิกายน", " ธันวาคม"}
-        Dim Month_Th() As Integer = {1, 2, 3, 4, 5, 6, 7, _
-                             8, 9, 10, 11, 12}
         Dim i As Integer
         If Session(" LangID") = 2 Then
             For i = 0 To 11
                 Rdo1_DdlMonth.Items.Add(Months_Th(i))
-                Rdo1_DdlMonth.Items(i).Value = Month_Th(i)
+                Rdo1_DdlMonth.Items(i).Value = Month(i)
 
                 Rdo2_DdlMonth.Items.Add(Months_Th(i))
-                Rdo2_DdlMonth.Items(i).Value = Month_Th(i)
+                Rdo2_DdlMonth.Items(i).Value = Month(i)
 
                 Rdo3s_DdlMonth.Items.Add(Months_Th(i))
-                Rdo3s_DdlMonth.Items(i).Value = Month_Th(i)
+                Rdo3s_DdlMonth.Items(i).Value = Month(i)
 
                 Rdo3e_DdlMonth.Items.Add(Months_Th(i))
-                Rdo3e_DdlMonth.Items(i).Value = Month_Th(i)
+                Rdo3e_DdlMonth.Items(i).Value = Month(i)
             Next
         ElseIf Session(" LangID") = 1 Then
             For i = 0 To 11
@@ -118,16 +116,16 @@ Partial Class Reports_ReportCompareReceipt
         Else
             For i = 0 To 11
                 Rdo1_DdlMonth.Items.Add(Months_Th(i))
-                Rdo1_DdlMonth.Items(i).Value = Month_Th(i)
+                Rdo1_DdlMonth.Items(i).Value = Month(i)
 
                 Rdo2_DdlMonth.Items.Add(Months_Th(i))
-                Rdo2_DdlMonth.Items(i).Value = Month_Th(i)
+                Rdo2_DdlMonth.Items(i).Value = Month(i)
 
                 Rdo3s_DdlMonth.Items.Add(Months_Th(i))
-                Rdo3s_DdlMonth.Items(i).Value = Month_Th(i)
+                Rdo3s_DdlMonth.Items(i).Value = Month(i)
 
                 Rdo3e_DdlMonth.Items.Add(Months_Th(i))
-                Rdo3e_DdlMonth.Items(i).Value = Month_Th(i)
+                Rdo3e_DdlMonth.Items(i).Value = Month(i)
             Next
         End If
     End Sub
