@@ -134,7 +134,7 @@ Partial Class Reports_ReportCompareReceipt
     ''' end.
     ''' </summary>
     Public Sub ShowDay()
-        Dim i As Integer = 0
+        Dim i As Integer
         For i = 0 To 30
             Rdo1_DdlDay.Items.Add(i + 1)
             Rdo1_DdlDay.Items(i).Value = i + 1
