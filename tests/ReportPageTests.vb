@@ -1,5 +1,5 @@
 ''' <summary>
-''' The jobs of ReportCompareReceipt.aspx, through the site that run.sh serves. Each test puts its own
+''' What a user does on ReportCompareReceipt.aspx, through the site that run.sh serves. Each test puts its own
 ''' shops 9001 and 9002 and their bills into the database and removes them after.
 ''' </summary>
 Public Class ReportPageTests
